@@ -59,6 +59,7 @@ Namespace ASP
         <DebuggerNonUserCode()>
         Private Function __BuildControlTitle() As HtmlTitle
             Dim ctrl As HtmlTitle = New HtmlTitle()
+            Me.titleMaster = ctrl
             Return ctrl
         End Function
 
@@ -66,8 +67,8 @@ Namespace ASP
         Private Function __BuildControlStyleLink() As HtmlLink
             Dim ctrl As HtmlLink = New HtmlLink()
             ctrl.Href = "Estilo.css"
-            ctrl.SetAttribute("rel", "stylesheet")
-            ctrl.SetAttribute("type", "text/css")
+            CType(ctrl, IAttributeAccessor).SetAttribute("rel", "stylesheet")
+            CType(ctrl, IAttributeAccessor).SetAttribute("type", "text/css")
             Return ctrl
         End Function
 

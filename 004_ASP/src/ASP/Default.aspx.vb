@@ -383,9 +383,10 @@ Namespace ASP
         Public Sub __DataBinding__control28(ByVal sender As Object, ByVal e As System.EventArgs)
             Dim dataBindingExpressionBuilderTarget As LinkButton = CType(sender, LinkButton)
             Dim Container As IDataItemContainer = CType(dataBindingExpressionBuilderTarget.BindingContainer, IDataItemContainer)
-            ' The link carries the row's EstatusEnvio as its command argument, after ToEntero.
-            ' That value is also kept as the second data key.
-            dataBindingExpressionBuilderTarget.CommandArgument = System.Convert.ToString(ToEntero(Eval("EstatusEnvio").ToString()), System.Globalization.CultureInfo.CurrentCulture)
+            ' The link carries its row's index as its command argument: Mono's GridView takes a
+            ' non-empty argument of the Update command as the index of the row to update. The row's
+            ' EstatusEnvio is kept as the second data key.
+            dataBindingExpressionBuilderTarget.CommandArgument = System.Convert.ToString(Container.DisplayIndex, System.Globalization.CultureInfo.CurrentCulture)
         End Sub
 
         <System.Diagnostics.DebuggerNonUserCode()>
