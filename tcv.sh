@@ -52,8 +52,13 @@ XML
 stop() {
     [ -f "$TCV_RUN/nginx.pid" ] && nginx -e "$TCV_RUN/nginx-error.log" -c "$TCV_RUN/nginx.conf" -s stop || true
     for f in fastcgi sqlserver; do
-        [ -f "$TCV_RUN/$f.pid" ] && kill "$(cat "$TCV_RUN/$f.pid")" 2>/dev/null || true
-        rm -f "$TCV_RUN/$f.pid"
+        if [ -f "$TCV_RUN/$f.pid" ]; then
+            local pid; pid=$(cat "$TCV_RUN/$f.pid")
+            kill "$pid" 2>/dev/null || true
+            # Its port must be free before the next start.
+            for i in $(seq 50); do kill -0 "$pid" 2>/dev/null || break; sleep 0.2; done
+            rm -f "$TCV_RUN/$f.pid"
+        fi
     done
 }
 
