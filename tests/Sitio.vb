@@ -8,6 +8,7 @@ Public Class Sitio
     Private ReadOnly Galletas As New CookieContainer()
     Public Pagina As String
     Public Direccion As Uri
+    Public Espera As Integer = 100000
 
     Public Function Abrir(ByVal Ruta As String) As String
         Return Pide(New Uri(Url, Ruta), Nothing)
@@ -68,6 +69,7 @@ Public Class Sitio
     Private Function Pide(ByVal Direccion As Uri, ByVal Cuerpo As String) As String
         Dim Peticion As HttpWebRequest = CType(WebRequest.Create(Direccion), HttpWebRequest)
         Peticion.CookieContainer = Galletas
+        Peticion.Timeout = Espera
         If Cuerpo IsNot Nothing Then
             Peticion.Method = "POST"
             Peticion.ContentType = "application/x-www-form-urlencoded"
@@ -112,18 +114,20 @@ Public Class Sitio
     End Sub
 
     ''' <summary>
-    ''' Unless the header already shows it, writes the station and restarts the site (a touched web.config makes ASP.NET start the
-    ''' application again), then waits until the header shows the new station.
+    ''' Unless the header already shows it, writes the station and restarts the site (a rewritten web.config makes ASP.NET start
+    ''' the application again), then waits until the header shows the new station.
     ''' </summary>
     Public Shared Sub Estacion(ByVal NumEs As Integer, ByVal Siglas As String, ByVal RazonSocial As String, ByVal ClavePemex As String)
         Dim Actual As New Sitio()
         Actual.Abrir("Login.aspx")
         If Actual.Texto("lblNumEs") = String.Format("{0} ({1})", NumEs, Siglas) AndAlso Actual.Texto("lblRazonSocial") = RazonSocial AndAlso Actual.Texto("lblClavePemex") = ClavePemex Then Return
         Sql("UPDATE Estacion SET NumEs = @p0, Siglas = @p1, RazonSocial = @p2, ClavePemex = @p3", NumEs, Siglas, RazonSocial, ClavePemex)
-        IO.File.SetLastWriteTime(IO.Path.Combine(Environment.GetEnvironmentVariable("TCV_SITE"), "web.config"), DateTime.Now)
+        Dim Configuracion As String = IO.Path.Combine(Environment.GetEnvironmentVariable("TCV_SITE"), "web.config")
+        IO.File.WriteAllText(Configuracion, IO.File.ReadAllText(Configuracion))
         For Intento As Integer = 1 To 120
             Try
-                Dim Visita As New Sitio()
+                ' A request that reaches the server while the application restarts can go unanswered.
+                Dim Visita As New Sitio() With {.Espera = 10000}
                 Visita.Abrir("Login.aspx")
                 If Visita.Texto("lblNumEs") = String.Format("{0} ({1})", NumEs, Siglas) AndAlso Visita.Texto("lblClavePemex") = ClavePemex Then Return
             Catch ex As WebException
