@@ -118,18 +118,16 @@ Public Class Sitio
     ''' the application again), then waits until the header shows the new station.
     ''' </summary>
     Public Shared Sub Estacion(ByVal NumEs As Integer, ByVal Siglas As String, ByVal RazonSocial As String, ByVal ClavePemex As String)
-        Dim Actual As New Sitio()
-        Actual.Abrir("Login.aspx")
-        If Actual.Texto("lblNumEs") = String.Format("{0} ({1})", NumEs, Siglas) AndAlso Actual.Texto("lblRazonSocial") = RazonSocial AndAlso Actual.Texto("lblClavePemex") = ClavePemex Then Return
+        Dim Muestra = Function(Visita As Sitio) Visita.Abrir("Login.aspx") IsNot Nothing AndAlso Visita.Texto("lblNumEs") = String.Format("{0} ({1})", NumEs, Siglas) AndAlso
+                                                Visita.Texto("lblRazonSocial") = RazonSocial AndAlso Visita.Texto("lblClavePemex") = ClavePemex
+        If Muestra(New Sitio()) Then Return
         Sql("UPDATE Estacion SET NumEs = @p0, Siglas = @p1, RazonSocial = @p2, ClavePemex = @p3", NumEs, Siglas, RazonSocial, ClavePemex)
         Dim Configuracion As String = IO.Path.Combine(Environment.GetEnvironmentVariable("TCV_SITE"), "web.config")
         IO.File.WriteAllText(Configuracion, IO.File.ReadAllText(Configuracion))
         For Intento As Integer = 1 To 120
             Try
                 ' A request that reaches the server while the application restarts can go unanswered.
-                Dim Visita As New Sitio() With {.Espera = 10000}
-                Visita.Abrir("Login.aspx")
-                If Visita.Texto("lblNumEs") = String.Format("{0} ({1})", NumEs, Siglas) AndAlso Visita.Texto("lblClavePemex") = ClavePemex Then Return
+                If Muestra(New Sitio() With {.Espera = 10000}) Then Return
             Catch ex As WebException
             End Try
             Threading.Thread.Sleep(1000)
