@@ -114,16 +114,19 @@ Public Class Sitio
     End Sub
 
     ''' <summary>
-    ''' Unless the header already shows it, writes the station and restarts the site (a rewritten web.config makes ASP.NET start
-    ''' the application again), then waits until the header shows the new station.
+    ''' Unless the header already shows it under that server culture, writes the station and the culture and restarts the
+    ''' site (a rewritten web.config makes ASP.NET start the application again), then waits until the header shows the new
+    ''' station. A change of culture alone needs another station too, or the wait can end before the restart.
     ''' </summary>
-    Public Shared Sub Estacion(ByVal NumEs As Integer, ByVal Siglas As String, ByVal RazonSocial As String, ByVal ClavePemex As String)
+    Public Shared Sub Estacion(ByVal NumEs As Integer, ByVal Siglas As String, ByVal RazonSocial As String, ByVal ClavePemex As String, Optional ByVal Cultura As String = "es-MX")
         Dim Muestra = Function(Visita As Sitio) Visita.Abrir("Login.aspx") IsNot Nothing AndAlso Visita.Texto("lblNumEs") = String.Format("{0} ({1})", NumEs, Siglas) AndAlso
                                                 Visita.Texto("lblRazonSocial") = RazonSocial AndAlso Visita.Texto("lblClavePemex") = ClavePemex
-        If Muestra(New Sitio()) Then Return
-        Sql("UPDATE Estacion SET NumEs = @p0, Siglas = @p1, RazonSocial = @p2, ClavePemex = @p3", NumEs, Siglas, RazonSocial, ClavePemex)
         Dim Configuracion As String = IO.Path.Combine(Environment.GetEnvironmentVariable("TCV_SITE"), "web.config")
-        IO.File.WriteAllText(Configuracion, IO.File.ReadAllText(Configuracion))
+        Dim Actual As String = IO.File.ReadAllText(Configuracion)
+        Dim Nueva As String = Regex.Replace(Actual, "(\sculture="")[^""]*", "${1}" & Cultura)
+        If Nueva = Actual AndAlso Muestra(New Sitio()) Then Return
+        Sql("UPDATE Estacion SET NumEs = @p0, Siglas = @p1, RazonSocial = @p2, ClavePemex = @p3", NumEs, Siglas, RazonSocial, ClavePemex)
+        IO.File.WriteAllText(Configuracion, Nueva)
         For Intento As Integer = 1 To 120
             Try
                 ' A request that reaches the server while the application restarts can go unanswered.

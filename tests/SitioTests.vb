@@ -73,6 +73,15 @@ Public Class SitioTests
         Assert.Equal("ARCHIVO XML GENERADO", Visita.Texto("lblEstatusArchivoProximoEnvio"))
         Assert.Equal(Fecha(Hoy.AddDays(3).AddHours(10)), Visita.Texto("lblFechaEnvioProximoArchivo"))
         Assert.EndsWith("images/sem-verde.png", Visita.Imagen("imgProximoEnvio"))
+
+        ' A month-first server culture keeps the day-first schedule: a file of 04-03 09:00 is due 05-03 at 10:00.
+        Sitio.Transmisiones({7003, #3/4/2026 8:00:00 AM#, #3/4/2026 9:00:00 AM#, 11, Nothing})
+        Sitio.Estacion(NumEs + 1, Siglas, RazonSocial, Clave, "en-US")
+        Try
+            Assert.Equal("05-03-2026 10:00:00", Encabezado().Texto("lblFechaEnvioProximoArchivo"))
+        Finally
+            Sitio.Estacion(NumEs, Siglas, RazonSocial, Clave)
+        End Try
     End Sub
 
     <Fact>
@@ -91,6 +100,19 @@ Public Class SitioTests
 
         Visita.Enviar(Visita.Nombre("txtFechaInicial"), "01/01/2001", Visita.Nombre("txtFechaFinal"), "31/01/2001", Visita.Nombre("btnBuscar"), "Buscar")
         Assert.Contains("No se encontraron Registros de Transmisiones", Visita.Pagina)
+
+        ' A month-first server culture still reads the boxes day first.
+        Sitio.Transmisiones({7105, #3/4/2026#, #3/4/2026 1:00:00 AM#, 3, "ARCHIVO RECIBIDO"},
+                            {7106, #4/3/2026#, #4/3/2026 1:00:00 AM#, 3, "ARCHIVO RECIBIDO"})
+        Sitio.Estacion(NumEs + 1, Siglas, RazonSocial, Clave, "en-US")
+        Try
+            Visita = Lista()
+            Visita.Enviar(Visita.Nombre("txtFechaInicial"), "01/03/2026", Visita.Nombre("txtFechaFinal"), "10/03/2026", Visita.Nombre("btnBuscar"), "Buscar")
+            Assert.Contains(">7105<", Visita.Pagina)
+            Assert.DoesNotContain(">7106<", Visita.Pagina)
+        Finally
+            Sitio.Estacion(NumEs, Siglas, RazonSocial, Clave)
+        End Try
     End Sub
 
     <Fact>

@@ -42,109 +42,109 @@ Partial Class MasterPage
         Dim HorasProgramadas As Integer
 
 
-        Dim clsMovSAT As New ClsTransmisiones(EstacionActual.BaseDatos, EstacionActual.ServidorSQL)
+        Using clsMovSAT As New ClsTransmisiones(EstacionActual.BaseDatos, EstacionActual.ServidorSQL)
 
-        If clsMovSAT.GetCovesUltimoEnvio() Then
-            If clsMovSAT.DtResultados.Rows.Count > 0 Then
+            If clsMovSAT.GetCovesUltimoEnvio() Then
+                If clsMovSAT.DtResultados.Rows.Count > 0 Then
 
-                UltimaFechaEnvio = FechaDefault
-                ProximaFechaEnvio = FechaDefault
-                ProximaFechaProgramada = FechaDefault
-                ' Rows are applied in order, so for each status group the last matching row
-                ' overwrites earlier ones.
-                For Each dr As DataRow In clsMovSAT.DtResultados.Rows
-                    Select Case ToEntero(dr("EstatusEnvio").ToString)
-                        Case 3, 13
-                            'envio
-                            UltimaFechaEnvio = ToDateTime(dr("FechaFin").ToString)
-                            Me.lblFechaArchivoUltimoEnvio.Text = ToDateTime(dr("FechaFin").ToString).ToString("dd-MM-yyyy HH:mm:ss")
-                            Me.lblFechaEnvioUltimoArchivo.Text = ToDateTime(dr("FechaEnvio").ToString).ToString("dd-MM-yyyy HH:mm:ss")
-                            Me.lblRespuestaPEMEXUltimoEnvio.Text = dr("RespuestaPEMEX").ToString
-                            Select Case dr("RespuestaPEMEX").ToString.Trim.ToUpper
-                                Case "ARCHIVO RECIBIDO"
-                                    Me.imgUltimoEnvio1.ImageUrl = "~/images/sem-verde.png"
-                                    Me.imgUltimoEnvio2.ImageUrl = "~/images/sem-amarillo.png"
-                                Case "ARCHIVO PROCESADO"
-                                    Me.imgUltimoEnvio1.ImageUrl = "~/images/sem-verde.png"
-                                    Me.imgUltimoEnvio2.ImageUrl = "~/images/sem-verde.png"
-                                Case "ARCHIVO CON ERROR EN PROCESAMIENTO"
-                                    Me.imgUltimoEnvio1.ImageUrl = "~/images/sem-verde.png"
-                                    Me.imgUltimoEnvio2.ImageUrl = "~/images/sem-rojo.png"
-                                Case Else
-                                    ' An empty response leaves both lights as they were.
-                                    If Not dr("RespuestaPEMEX").ToString.Trim = "" Then
-                                        Me.imgUltimoEnvio1.ImageUrl = "~/images/sem-rojo.png"
+                    UltimaFechaEnvio = FechaDefault
+                    ProximaFechaEnvio = FechaDefault
+                    ProximaFechaProgramada = FechaDefault
+                    ' Rows are applied in order, so for each status group the last matching row
+                    ' overwrites earlier ones.
+                    For Each dr As DataRow In clsMovSAT.DtResultados.Rows
+                        Select Case ToEntero(dr("EstatusEnvio").ToString)
+                            Case 3, 13
+                                'envio
+                                UltimaFechaEnvio = ToDateTime(dr("FechaFin").ToString)
+                                Me.lblFechaArchivoUltimoEnvio.Text = ToDateTime(dr("FechaFin").ToString).ToString("dd-MM-yyyy HH:mm:ss")
+                                Me.lblFechaEnvioUltimoArchivo.Text = ToDateTime(dr("FechaEnvio").ToString).ToString("dd-MM-yyyy HH:mm:ss")
+                                Me.lblRespuestaPEMEXUltimoEnvio.Text = dr("RespuestaPEMEX").ToString
+                                Select Case dr("RespuestaPEMEX").ToString.Trim.ToUpper
+                                    Case "ARCHIVO RECIBIDO"
+                                        Me.imgUltimoEnvio1.ImageUrl = "~/images/sem-verde.png"
+                                        Me.imgUltimoEnvio2.ImageUrl = "~/images/sem-amarillo.png"
+                                    Case "ARCHIVO PROCESADO"
+                                        Me.imgUltimoEnvio1.ImageUrl = "~/images/sem-verde.png"
+                                        Me.imgUltimoEnvio2.ImageUrl = "~/images/sem-verde.png"
+                                    Case "ARCHIVO CON ERROR EN PROCESAMIENTO"
+                                        Me.imgUltimoEnvio1.ImageUrl = "~/images/sem-verde.png"
                                         Me.imgUltimoEnvio2.ImageUrl = "~/images/sem-rojo.png"
-                                    End If
-                            End Select
-                        Case 1, 11
-                            'IA generado
-                            ProximaFechaEnvio = ToDateTime(dr("FechaFin").ToString)
-                            Me.lblEstatusArchivoProximoEnvio.Text = "ARCHIVO XML GENERADO"
-                        Case 4, 14
-                            'enviado con error
-                            ProximaFechaEnvio = ToDateTime(dr("FechaFin").ToString)
-                            Me.lblEstatusArchivoProximoEnvio.Text = dr("RespuestaPEMEX").ToString
+                                    Case Else
+                                        ' An empty response leaves both lights as they were.
+                                        If Not dr("RespuestaPEMEX").ToString.Trim = "" Then
+                                            Me.imgUltimoEnvio1.ImageUrl = "~/images/sem-rojo.png"
+                                            Me.imgUltimoEnvio2.ImageUrl = "~/images/sem-rojo.png"
+                                        End If
+                                End Select
+                            Case 1, 11
+                                'IA generado
+                                ProximaFechaEnvio = ToDateTime(dr("FechaFin").ToString)
+                                Me.lblEstatusArchivoProximoEnvio.Text = "ARCHIVO XML GENERADO"
+                            Case 4, 14
+                                'enviado con error
+                                ProximaFechaEnvio = ToDateTime(dr("FechaFin").ToString)
+                                Me.lblEstatusArchivoProximoEnvio.Text = dr("RespuestaPEMEX").ToString
+                        End Select
+
+                    Next
+
+                    ' With no generated or error row, the next file date is the last send plus one
+                    ' day; with no send row either, it stays in the sentinel year.
+                    If ProximaFechaEnvio.Year = 1979 Then
+                        ProximaFechaEnvio = UltimaFechaEnvio.AddDays(1)
+                        Me.lblEstatusArchivoProximoEnvio.Text = "ARCHIVO XML NO GENERADO"
+                    End If
+
+
+                    Me.lblFechaArchivoProximoEnvio.Text = ToDateTime(ProximaFechaEnvio.ToString).ToString("dd-MM-yyyy HH:mm:ss")
+
+                    ' The tenth character of ClavePemex picks the send hour as 4 + 2 × digit, so "3"
+                    ' gives 10:00. A non-digit leaves the hour at 0, and a key shorter than ten
+                    ' characters throws here.
+                    Select Case EstacionActual.ClavePemex.Substring(9, 1)
+                        Case "0"
+                            HorasProgramadas = 4
+                        Case "1"
+                            HorasProgramadas = 6
+                        Case "2"
+                            HorasProgramadas = 8
+                        Case "3"
+                            HorasProgramadas = 10
+                        Case "4"
+                            HorasProgramadas = 12
+                        Case "5"
+                            HorasProgramadas = 14
+                        Case "6"
+                            HorasProgramadas = 16
+                        Case "7"
+                            HorasProgramadas = 18
+                        Case "8"
+                            HorasProgramadas = 20
+                        Case "9"
+                            HorasProgramadas = 22
                     End Select
 
-                Next
+                    ' The schedule is the day after the next file date, at the hour chosen above.
+                    ProximaFechaProgramada = New DateTime(ProximaFechaEnvio.AddDays(1).Year, ProximaFechaEnvio.AddDays(1).Month, ProximaFechaEnvio.AddDays(1).Day, HorasProgramadas, 0, 0)
+                    ProximaFechaEnvio = ProximaFechaProgramada
 
-                ' With no generated or error row, the next file date is the last send plus one
-                ' day; with no send row either, it stays in the sentinel year.
-                If ProximaFechaEnvio.Year = 1979 Then
-                    ProximaFechaEnvio = UltimaFechaEnvio.AddDays(1)
-                    Me.lblEstatusArchivoProximoEnvio.Text = "ARCHIVO XML NO GENERADO"
+
+                    Me.lblFechaEnvioProximoArchivo.Text = ProximaFechaEnvio.ToString("dd-MM-yyyy HH:mm:ss")
+
+                    ' Green while the schedule is still ahead and red only once it is more than two
+                    ' hours late. Within those two hours the light is left as it was.
+                    If ProximaFechaEnvio > Now Then
+                        Me.imgProximoEnvio.ImageUrl = "~/images/sem-verde.png"
+                    ElseIf ProximaFechaEnvio.AddHours(2) < Now Then
+                        Me.imgProximoEnvio.ImageUrl = "~/images/sem-rojo.png"
+                    End If
+
                 End If
-
-
-                Me.lblFechaArchivoProximoEnvio.Text = ToDateTime(ProximaFechaEnvio.ToString).ToString("dd-MM-yyyy HH:mm:ss")
-
-                ' The tenth character of ClavePemex picks the send hour as 4 + 2 × digit, so "3"
-                ' gives 10:00. A non-digit leaves the hour at 0, and a key shorter than ten
-                ' characters throws here.
-                Select Case EstacionActual.ClavePemex.Substring(9, 1)
-                    Case "0"
-                        HorasProgramadas = 4
-                    Case "1"
-                        HorasProgramadas = 6
-                    Case "2"
-                        HorasProgramadas = 8
-                    Case "3"
-                        HorasProgramadas = 10
-                    Case "4"
-                        HorasProgramadas = 12
-                    Case "5"
-                        HorasProgramadas = 14
-                    Case "6"
-                        HorasProgramadas = 16
-                    Case "7"
-                        HorasProgramadas = 18
-                    Case "8"
-                        HorasProgramadas = 20
-                    Case "9"
-                        HorasProgramadas = 22
-                End Select
-
-                ' The schedule is the day after the next file date, at the hour chosen above.
-                ProximaFechaProgramada = New DateTime(ProximaFechaEnvio.AddDays(1).Year, ProximaFechaEnvio.AddDays(1).Month, ProximaFechaEnvio.AddDays(1).Day, HorasProgramadas, 0, 0)
-                ProximaFechaEnvio = CDate(ProximaFechaProgramada.ToString("dd-MM-yyyy HH:mm:ss"))
-
-
-                Me.lblFechaEnvioProximoArchivo.Text = ProximaFechaEnvio.ToString("dd-MM-yyyy HH:mm:ss")
-
-                ' Green while the schedule is still ahead and red only once it is more than two
-                ' hours late. Within those two hours the light is left as it was.
-                If ProximaFechaEnvio > Now Then
-                    Me.imgProximoEnvio.ImageUrl = "~/images/sem-verde.png"
-                ElseIf ProximaFechaEnvio.AddHours(2) < Now Then
-                    Me.imgProximoEnvio.ImageUrl = "~/images/sem-rojo.png"
-                End If
-
             End If
-        End If
 
 
-        clsMovSAT.Dispose()
+        End Using
     End Sub
 
 End Class

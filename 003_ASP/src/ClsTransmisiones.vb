@@ -32,8 +32,10 @@ Public Class ClsTransmisiones
                                       "AND t.FechaInicio >= @FechaInicial AND t.FechaInicio < @FechaFinal ORDER BY t.FechaInicio")
         Comando.Parameters.AddWithValue("@NumTransmision", NumTransmision)
         Comando.Parameters.AddWithValue("@EstatusEnvio", EstatusEnvio)
-        Comando.Parameters.AddWithValue("@FechaInicial", ToDateTime(FechaInicial).Date)
-        Comando.Parameters.AddWithValue("@FechaFinal", ToDateTime(FechaFinal).Date.AddDays(1))
+        ' Las fechas de la pagina van con el dia primero, sea cual sea la cultura del servidor.
+        Dim DiaPrimero As Globalization.CultureInfo = Globalization.CultureInfo.GetCultureInfo("es-MX")
+        Comando.Parameters.AddWithValue("@FechaInicial", ToDateTime(FechaInicial, DiaPrimero).Date)
+        Comando.Parameters.AddWithValue("@FechaFinal", ToDateTime(FechaFinal, DiaPrimero).Date.AddDays(1))
         DtResultados = New DataTable()
         Return Consulta(Comando, DtResultados)
     End Function

@@ -20,11 +20,11 @@ Public Module Funciones
     End Function
 
     ''' <summary>
-    ''' Convierte el texto a fecha con la cultura actual; un texto vacio o no valido da DateTime.MinValue.
+    ''' Convierte el texto a fecha con la cultura dada, o con la actual; un texto vacio o no valido da DateTime.MinValue.
     ''' </summary>
-    Public Function ToDateTime(ByVal Texto As String) As DateTime
+    Public Function ToDateTime(ByVal Texto As String, Optional ByVal Cultura As IFormatProvider = Nothing) As DateTime
         Dim Valor As DateTime
-        DateTime.TryParse(Texto, Valor)
+        DateTime.TryParse(Texto, Cultura, Globalization.DateTimeStyles.None, Valor)
         Return Valor
     End Function
 

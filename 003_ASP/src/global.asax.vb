@@ -39,11 +39,12 @@ Public Class global_asax
             ' Application("Estacion") unset.
             If Not Trim(Application("ServidorSQL").ToString) = "" Then
                 ClaseParametros = New ClsEstacion(Application("BaseDatos").ToString, Application("ServidorSQL").ToString)
-                Application("Estacion") = ClaseParametros.GetEstacion
-                DirectCast(Application("Estacion"), Estacion).ServidorSQL = Application("ServidorSQL").ToString
-                DirectCast(Application("Estacion"), Estacion).BaseDatos = Application("BaseDatos").ToString
-                DirectCast(Application("Estacion"), Estacion).BaseDatosActual = Application("BaseDatos").ToString
-                ClaseParametros.Dispose()
+                Using ClaseParametros
+                    Application("Estacion") = ClaseParametros.GetEstacion
+                    DirectCast(Application("Estacion"), Estacion).ServidorSQL = Application("ServidorSQL").ToString
+                    DirectCast(Application("Estacion"), Estacion).BaseDatos = Application("BaseDatos").ToString
+                    DirectCast(Application("Estacion"), Estacion).BaseDatosActual = Application("BaseDatos").ToString
+                End Using
             End If
         End If
     End Sub
@@ -66,6 +67,7 @@ Public Class global_asax
             Catch
                 Instrucciones = ""
             End Try
+            key.Close()
         End If
         Leer = Instrucciones
     End Function

@@ -19,12 +19,12 @@ Partial Public Class _Default
 
 
     Protected Sub btnBuscar_Click(sender As Object, e As System.EventArgs) Handles btnBuscar.Click
-        Dim objTransmisiones As ClsTransmisiones = New ClsTransmisiones(EstacionActual.BaseDatos, EstacionActual.ServidorSQL)
-        If objTransmisiones.GetCovesTransmisiones(-1, -1, txtFechaInicial.Text, txtFechaFinal.Text) Then
-            Me.gvTransmisiones.DataSource = FiltraParametros(objTransmisiones.DtResultados, "", "FechaInicio", Nothing)
-            Me.gvTransmisiones.DataBind()
-        End If
-        objTransmisiones.Dispose()
+        Using objTransmisiones As ClsTransmisiones = New ClsTransmisiones(EstacionActual.BaseDatos, EstacionActual.ServidorSQL)
+            If objTransmisiones.GetCovesTransmisiones(-1, -1, txtFechaInicial.Text, txtFechaFinal.Text) Then
+                Me.gvTransmisiones.DataSource = FiltraParametros(objTransmisiones.DtResultados, "", "FechaInicio", Nothing)
+                Me.gvTransmisiones.DataBind()
+            End If
+        End Using
     End Sub
 
     Protected Sub gvTransmisiones_RowDataBound(sender As Object, e As System.Web.UI.WebControls.GridViewRowEventArgs) Handles gvTransmisiones.RowDataBound
