@@ -27,6 +27,19 @@ Public Class SitioTests
         Return Visita
     End Function
 
+    ''' <summary>
+    ''' Runs the case on the site restarted under a month-first culture (en-US), then restarts it as before. The
+    ''' restart needs another station, so the wait can tell it from the running site.
+    ''' </summary>
+    Private Sub MesPrimero(ByVal Caso As Action)
+        Sitio.Estacion(NumEs + 1, Siglas, RazonSocial, Clave, "en-US")
+        Try
+            Caso()
+        Finally
+            Sitio.Estacion(NumEs, Siglas, RazonSocial, Clave)
+        End Try
+    End Sub
+
     ' --- Jobs ---
 
     <Fact>
@@ -76,12 +89,7 @@ Public Class SitioTests
 
         ' A month-first server culture keeps the day-first schedule: a file of 04-03 09:00 is due 05-03 at 10:00.
         Sitio.Transmisiones({7003, #3/4/2026 8:00:00 AM#, #3/4/2026 9:00:00 AM#, 11, Nothing})
-        Sitio.Estacion(NumEs + 1, Siglas, RazonSocial, Clave, "en-US")
-        Try
-            Assert.Equal("05-03-2026 10:00:00", Encabezado().Texto("lblFechaEnvioProximoArchivo"))
-        Finally
-            Sitio.Estacion(NumEs, Siglas, RazonSocial, Clave)
-        End Try
+        MesPrimero(Sub() Assert.Equal("05-03-2026 10:00:00", Encabezado().Texto("lblFechaEnvioProximoArchivo")))
     End Sub
 
     <Fact>
@@ -104,15 +112,12 @@ Public Class SitioTests
         ' A month-first server culture still reads the boxes day first.
         Sitio.Transmisiones({7105, #3/4/2026#, #3/4/2026 1:00:00 AM#, 3, "ARCHIVO RECIBIDO"},
                             {7106, #4/3/2026#, #4/3/2026 1:00:00 AM#, 3, "ARCHIVO RECIBIDO"})
-        Sitio.Estacion(NumEs + 1, Siglas, RazonSocial, Clave, "en-US")
-        Try
-            Visita = Lista()
-            Visita.Enviar(Visita.Nombre("txtFechaInicial"), "01/03/2026", Visita.Nombre("txtFechaFinal"), "10/03/2026", Visita.Nombre("btnBuscar"), "Buscar")
-            Assert.Contains(">7105<", Visita.Pagina)
-            Assert.DoesNotContain(">7106<", Visita.Pagina)
-        Finally
-            Sitio.Estacion(NumEs, Siglas, RazonSocial, Clave)
-        End Try
+        MesPrimero(Sub()
+                       Visita = Lista()
+                       Visita.Enviar(Visita.Nombre("txtFechaInicial"), "01/03/2026", Visita.Nombre("txtFechaFinal"), "10/03/2026", Visita.Nombre("btnBuscar"), "Buscar")
+                       Assert.Contains(">7105<", Visita.Pagina)
+                       Assert.DoesNotContain(">7106<", Visita.Pagina)
+                   End Sub)
     End Sub
 
     <Fact>
