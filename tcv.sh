@@ -21,7 +21,7 @@ build() {
     cp $m/jquery.fancybox/source/jquery.fancybox.js $s/jquery.fancybox-1.3.4.js
     cp $m/jquery.maskedinput/src/jquery.maskedinput.js $s/jquery.maskedinput-1.2.2.min.js
     cp stubs/Scripts/jquery.thickbox.js $s/jquery.thickbox.js
-    for p in 001_ASP/src/App.vbproj 004_ASP/src/App.vbproj stubs/SqlServer/SqlServer.vbproj "$@"; do
+    for p in src/TCV.Master/App.vbproj src/TCV.Paginas/App.vbproj stubs/SqlServer/SqlServer.vbproj "$@"; do
         dotnet build "$p" -nologo -v q
     done
 }
