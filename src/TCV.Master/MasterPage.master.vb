@@ -68,7 +68,7 @@ Public Class MasterPage
     ''' Carga las fechas de envio de la estacion
     ''' </summary>
     Protected Sub CargaFechasEnvio()
-        Using sqlBase As New ClsTransmisiones(EstacionActual.BaseDatos, EstacionActual.ServidorSQL)
+        Using objTransmisiones As New ClsTransmisiones(EstacionActual.BaseDatos, EstacionActual.ServidorSQL)
             Dim DR As DataRow
             Dim FechaUltimoEnvio, FechaProximoArchivo, FechaProximoEnvio As DateTime
             Dim HorasEnvio As Integer
@@ -76,7 +76,7 @@ Public Class MasterPage
 
             ' If the query fails or returns no rows, every date label and image keeps its markup
             ' value.
-            If sqlBase.GetCovesUltimoEnvio AndAlso sqlBase.DtResultados.Rows.Count > 0 Then
+            If objTransmisiones.GetCovesUltimoEnvio AndAlso objTransmisiones.DtResultados.Rows.Count > 0 Then
 
                 'Inicializar Variables
                 FechaUltimoEnvio = New DateTime(1979, 1, 28)
@@ -87,7 +87,7 @@ Public Class MasterPage
                 '**********************
                 'Revisa tabla CovesE para obtener fecha del ultimo envio
                 '**********************
-                For Each DR In sqlBase.DtResultados.Rows
+                For Each DR In objTransmisiones.DtResultados.Rows
                     ' Each matching row overwrites the earlier values, so the last matching row in
                     ' result order wins.
                     Select Case ToEntero(DR("EstatusEnvio").ToString)

@@ -42,17 +42,17 @@ Partial Class MasterPage
         Dim HorasProgramadas As Integer
 
 
-        Using clsMovSAT As New ClsTransmisiones(EstacionActual.BaseDatos, EstacionActual.ServidorSQL)
+        Using objTransmisiones As New ClsTransmisiones(EstacionActual.BaseDatos, EstacionActual.ServidorSQL)
 
-            If clsMovSAT.GetCovesUltimoEnvio() Then
-                If clsMovSAT.DtResultados.Rows.Count > 0 Then
+            If objTransmisiones.GetCovesUltimoEnvio() Then
+                If objTransmisiones.DtResultados.Rows.Count > 0 Then
 
                     UltimaFechaEnvio = FechaDefault
                     ProximaFechaEnvio = FechaDefault
                     ProximaFechaProgramada = FechaDefault
                     ' Rows are applied in order, so for each status group the last matching row
                     ' overwrites earlier ones.
-                    For Each dr As DataRow In clsMovSAT.DtResultados.Rows
+                    For Each dr As DataRow In objTransmisiones.DtResultados.Rows
                         Select Case ToEntero(dr("EstatusEnvio").ToString)
                             Case 3, 13
                                 'envio

@@ -46,18 +46,18 @@ Public Class Login
         ValidarUsuarios(txtUsuario.Text, txtContraseña.Text)
     End Sub
 
-    Protected Sub ValidarUsuarios(ByVal UUsuario As String, ByVal Contraseña As String)
+    Protected Sub ValidarUsuarios(ByVal NombreUsuario As String, ByVal Contraseña As String)
         ' Application("Estacion") must already be set, or this line throws.
-        Dim cUsuarios1 As ClsUsuarios = New ClsUsuarios(EstacionActual.BaseDatosActual, EstacionActual.ServidorSQL)
+        Dim objUsuarios As ClsUsuarios = New ClsUsuarios(EstacionActual.BaseDatosActual, EstacionActual.ServidorSQL)
         Dim Usr As Usuario = Nothing
 
-        Usr = cUsuarios1.ValidarUsuario(UUsuario, Contraseña)
+        Usr = objUsuarios.ValidarUsuario(NombreUsuario, Contraseña)
 
         ' This is written even when validation fails, so a failed attempt replaces any earlier
         ' user in the session with Nothing.
         Session("Usuario") = Usr
         Session("Estacion") = Me.EstacionActual
-        cUsuarios1.Dispose()
+        objUsuarios.Dispose()
 
         If Usr IsNot Nothing Then ' si coincide el usuario y la contraseña
             ' Every user gets the same ticket name "SIG", so the user object lives only in

@@ -53,23 +53,23 @@ Public Class global_asax
         ' Función que devuelve el valor de una clave del registro de windows
 
         Dim key As RegistryKey
-        Dim Instrucciones As String
+        Dim Valor As String
 
         key = Registry.LocalMachine.OpenSubKey("SOFTWARE\VELLARO\VELLARO\")
 
-        Instrucciones = ""
+        Valor = ""
 
         If Not key Is Nothing Then
             Try
                 ' A missing value makes GetValue return Nothing, so ToString throws; the catch
                 ' returns an empty string, the same as when the key is missing.
-                Instrucciones = key.GetValue(NombreClave).ToString
+                Valor = key.GetValue(NombreClave).ToString
             Catch
-                Instrucciones = ""
+                Valor = ""
             End Try
             key.Close()
         End If
-        Leer = Instrucciones
+        Leer = Valor
     End Function
 
 End Class
