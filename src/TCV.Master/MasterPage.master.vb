@@ -138,7 +138,7 @@ Public Class MasterPage
 
                 End If
 
-                lblFechaArchivoProximoEnvio.Text = ToDateTime(FechaProximoArchivo.ToString).ToString("dd-MM-yyyy HH:mm:ss")
+                lblFechaArchivoProximoEnvio.Text = FechaProximoArchivo.ToString("dd-MM-yyyy HH:mm:ss")
 
                 ' The tenth character of the supplier key picks the hour of the daily send: digit d
                 ' gives 4 + 2·d, so '3' gives 10:00. A key shorter than ten characters throws here,

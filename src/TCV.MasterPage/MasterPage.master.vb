@@ -97,7 +97,7 @@ Partial Class MasterPage
                     End If
 
 
-                    Me.lblFechaArchivoProximoEnvio.Text = ToDateTime(ProximaFechaEnvio.ToString).ToString("dd-MM-yyyy HH:mm:ss")
+                    Me.lblFechaArchivoProximoEnvio.Text = ProximaFechaEnvio.ToString("dd-MM-yyyy HH:mm:ss")
 
                     ' The tenth character of ClavePemex picks the send hour as 4 + 2 × digit, so "3"
                     ' gives 10:00. A non-digit leaves the hour at 0, and a key shorter than ten

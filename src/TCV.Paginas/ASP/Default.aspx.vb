@@ -54,7 +54,7 @@ Namespace ASP
 
         <System.Diagnostics.DebuggerNonUserCode()>
         Private Sub __BuildControlContent1(ByVal __ctrl As Control)
-            Dim __parser As IParserAccessor = CType(__ctrl, IParserAccessor)
+            Dim __parser As IParserAccessor = __ctrl
             __parser.AddParsedSubObject(New LiteralControl(vbCrLf))
         End Sub
 
@@ -66,7 +66,7 @@ Namespace ASP
             __ctrl.ApplyStyleSheetSkin(Me)
             __ctrl.ID = "lblTitulo"
             __ctrl.Font.Size = New FontUnit(New Unit(26, UnitType.Pixel))
-            Dim __parser As IParserAccessor = CType(__ctrl, IParserAccessor)
+            Dim __parser As IParserAccessor = __ctrl
             __parser.AddParsedSubObject(New LiteralControl("Transmisiones de Control Volumetrico"))
             Return __ctrl
         End Function
@@ -191,17 +191,16 @@ Namespace ASP
             Dim dataBindingExpressionBuilderTarget As Label = CType(sender, Label)
             ' Eval below reads the data item of the row being bound. This handler gives correct
             ' text only while the grid is running DataBind.
-            Dim Container As IDataItemContainer = CType(dataBindingExpressionBuilderTarget.BindingContainer, IDataItemContainer)
             ' {0:s} gives the sortable form yyyy-MM-ddTHH:mm:ss, and characters 11 to 18 are the
             ' time. For example, "2015-03-07T14:05:09" gives "14:05:09". The field must be a
             ' DateTime: a null or DBNull value formats to an empty string, and Substring then
             ' throws ArgumentOutOfRangeException.
-            dataBindingExpressionBuilderTarget.Text = System.Convert.ToString(Eval("FechaInicio", "{0:s}").Substring(11, 8), System.Globalization.CultureInfo.CurrentCulture)
+            dataBindingExpressionBuilderTarget.Text = Eval("FechaInicio", "{0:s}").Substring(11, 8)
         End Sub
 
         <System.Diagnostics.DebuggerNonUserCode()>
         Private Sub __BuildControl__control9(ByVal __ctrl As Control)
-            Dim __parser As IParserAccessor = CType(__ctrl, IParserAccessor)
+            Dim __parser As IParserAccessor = __ctrl
             __parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                "))
             Dim __label As Label = Me.__BuildControl__control10()
             __parser.AddParsedSubObject(__label)
@@ -237,15 +236,14 @@ Namespace ASP
 
         Public Sub __DataBinding__control14(ByVal sender As Object, ByVal e As System.EventArgs)
             Dim dataBindingExpressionBuilderTarget As Label = CType(sender, Label)
-            Dim Container As IDataItemContainer = CType(dataBindingExpressionBuilderTarget.BindingContainer, IDataItemContainer)
             ' Same slicing as the start time. FechaFin must be a non-null DateTime, or Substring
             ' throws on the empty string.
-            dataBindingExpressionBuilderTarget.Text = System.Convert.ToString(Eval("FechaFin", "{0:s}").Substring(11, 8), System.Globalization.CultureInfo.CurrentCulture)
+            dataBindingExpressionBuilderTarget.Text = Eval("FechaFin", "{0:s}").Substring(11, 8)
         End Sub
 
         <System.Diagnostics.DebuggerNonUserCode()>
         Private Sub __BuildControl__control13(ByVal __ctrl As Control)
-            Dim __parser As IParserAccessor = CType(__ctrl, IParserAccessor)
+            Dim __parser As IParserAccessor = __ctrl
             __parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                "))
             Dim __label As Label = Me.__BuildControl__control14()
             __parser.AddParsedSubObject(__label)
@@ -279,16 +277,15 @@ Namespace ASP
 
         Public Sub __DataBinding__control18(ByVal sender As Object, ByVal e As System.EventArgs)
             Dim dataBindingExpressionBuilderTarget As Label = CType(sender, Label)
-            Dim Container As IDataItemContainer = CType(dataBindingExpressionBuilderTarget.BindingContainer, IDataItemContainer)
             ' Eval returning Nothing makes ToString throw NullReferenceException, while DBNull
             ' gives an empty string. In the custom format, "/" and ":" are replaced by the current
             ' culture's date and time separators, and HH is a 24-hour clock.
-            dataBindingExpressionBuilderTarget.Text = System.Convert.ToString(ToDateTime(Eval("FechaEnvio").ToString()).ToString("dd/MM/yyyy HH:mm:ss"), System.Globalization.CultureInfo.CurrentCulture)
+            dataBindingExpressionBuilderTarget.Text = ToDateTime(Eval("FechaEnvio").ToString()).ToString("dd/MM/yyyy HH:mm:ss")
         End Sub
 
         <System.Diagnostics.DebuggerNonUserCode()>
         Private Sub __BuildControl__control17(ByVal __ctrl As Control)
-            Dim __parser As IParserAccessor = CType(__ctrl, IParserAccessor)
+            Dim __parser As IParserAccessor = __ctrl
             __parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                "))
             Dim __label As Label = Me.__BuildControl__control18()
             __parser.AddParsedSubObject(__label)
@@ -322,14 +319,13 @@ Namespace ASP
 
         Public Sub __DataBinding__control22(ByVal sender As Object, ByVal e As System.EventArgs)
             Dim dataBindingExpressionBuilderTarget As Label = CType(sender, Label)
-            Dim Container As IDataItemContainer = CType(dataBindingExpressionBuilderTarget.BindingContainer, IDataItemContainer)
             ' Same handling as the send date. FechaVerificacionEnvio must not be Nothing.
-            dataBindingExpressionBuilderTarget.Text = System.Convert.ToString(ToDateTime(Eval("FechaVerificacionEnvio").ToString()).ToString("dd/MM/yyyy HH:mm:ss"), System.Globalization.CultureInfo.CurrentCulture)
+            dataBindingExpressionBuilderTarget.Text = ToDateTime(Eval("FechaVerificacionEnvio").ToString()).ToString("dd/MM/yyyy HH:mm:ss")
         End Sub
 
         <System.Diagnostics.DebuggerNonUserCode()>
         Private Sub __BuildControl__control21(ByVal __ctrl As Control)
-            Dim __parser As IParserAccessor = CType(__ctrl, IParserAccessor)
+            Dim __parser As IParserAccessor = __ctrl
             __parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                "))
             Dim __label As Label = Me.__BuildControl__control22()
             __parser.AddParsedSubObject(__label)
@@ -391,7 +387,7 @@ Namespace ASP
 
         <System.Diagnostics.DebuggerNonUserCode()>
         Private Sub __BuildControl__control27(ByVal __ctrl As Control)
-            Dim __parser As IParserAccessor = CType(__ctrl, IParserAccessor)
+            Dim __parser As IParserAccessor = __ctrl
             __parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                "))
             Dim __linkButton As LinkButton = Me.__BuildControl__control28()
             __parser.AddParsedSubObject(__linkButton)
@@ -426,17 +422,16 @@ Namespace ASP
 
         Public Sub __DataBinding__control32(ByVal sender As Object, ByVal e As System.EventArgs)
             Dim dataBindingExpressionBuilderTarget As Image = CType(sender, Image)
-            Dim Container As IDataItemContainer = CType(dataBindingExpressionBuilderTarget.BindingContainer, IDataItemContainer)
             ' The reply is compared after Trim and ToUpper, so case and surrounding spaces do not
             ' matter. "ARCHIVO RECIBIDO" maps to yellow and "ARCHIVO PROCESADO" to green. Any
             ' other text, including an empty reply, maps to red. A Nothing value makes ToString
             ' throw.
-            dataBindingExpressionBuilderTarget.ImageUrl = System.Convert.ToString(If(Eval("RespuestaPEMEX").ToString().Trim().ToUpper() = "ARCHIVO RECIBIDO", "~/images/sem-amarillo.png", If(Eval("RespuestaPEMEX").ToString().Trim().ToUpper() = "ARCHIVO PROCESADO", "~/images/sem-verde.png", "~/images/sem-rojo.png")), System.Globalization.CultureInfo.CurrentCulture)
+            dataBindingExpressionBuilderTarget.ImageUrl = If(Eval("RespuestaPEMEX").ToString().Trim().ToUpper() = "ARCHIVO RECIBIDO", "~/images/sem-amarillo.png", If(Eval("RespuestaPEMEX").ToString().Trim().ToUpper() = "ARCHIVO PROCESADO", "~/images/sem-verde.png", "~/images/sem-rojo.png"))
         End Sub
 
         <System.Diagnostics.DebuggerNonUserCode()>
         Private Sub __BuildControl__control31(ByVal __ctrl As Control)
-            Dim __parser As IParserAccessor = CType(__ctrl, IParserAccessor)
+            Dim __parser As IParserAccessor = __ctrl
             __parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                "))
             Dim __image As Image = Me.__BuildControl__control32()
             __parser.AddParsedSubObject(__image)
@@ -519,7 +514,7 @@ Namespace ASP
 
         <System.Diagnostics.DebuggerNonUserCode()>
         Private Sub __BuildControlContent2(ByVal __ctrl As Control)
-            Dim __parser As IParserAccessor = CType(__ctrl, IParserAccessor)
+            Dim __parser As IParserAccessor = __ctrl
             __parser.AddParsedSubObject(New LiteralControl(vbCrLf & "    <table style=""height:500px; width: 100%"">" & vbCrLf & "        <tr>" & vbCrLf & "            <td style=""height:1px;"">&nbsp;</td>" & vbCrLf & "        </tr>" & vbCrLf & "        <tr>" & vbCrLf & "            <td style=""height:50px; text-align: center"">" & vbCrLf & "                "))
             Dim titleLabel As Label = Me.__BuildControllblTitulo()
             __parser.AddParsedSubObject(titleLabel)
@@ -561,7 +556,7 @@ Namespace ASP
             ' in MasterPage.master. A content template with no matching placeholder is an error.
             Me.AddContentTemplate("head", New CompiledTemplateBuilder(New BuildTemplateMethod(AddressOf Me.__BuildControlContent1)))
             Me.AddContentTemplate("ContentPlaceHolder1", New CompiledTemplateBuilder(New BuildTemplateMethod(AddressOf Me.__BuildControlContent2)))
-            Dim __parser As IParserAccessor = CType(__ctrl, IParserAccessor)
+            Dim __parser As IParserAccessor = __ctrl
             __parser.AddParsedSubObject(New LiteralControl(vbCrLf))
             __parser.AddParsedSubObject(New LiteralControl(vbCrLf & vbCrLf))
         End Sub
