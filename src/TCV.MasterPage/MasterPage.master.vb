@@ -38,7 +38,6 @@ Partial Class MasterPage
         ' Sentinel value; the year check after the loop uses it to tell whether any "generated" or
         ' "error" row was found.
         Dim FechaDefault As DateTime = #1/28/1979#
-        Dim ProximaFechaProgramada As DateTime
         Dim HorasProgramadas As Integer
 
 
@@ -49,7 +48,6 @@ Partial Class MasterPage
 
                     UltimaFechaEnvio = FechaDefault
                     ProximaFechaEnvio = FechaDefault
-                    ProximaFechaProgramada = FechaDefault
                     ' Rows are applied in order, so for each status group the last matching row
                     ' overwrites earlier ones.
                     For Each dr As DataRow In objTransmisiones.DtResultados.Rows
@@ -126,8 +124,7 @@ Partial Class MasterPage
                     End Select
 
                     ' The schedule is the day after the next file date, at the hour chosen above.
-                    ProximaFechaProgramada = New DateTime(ProximaFechaEnvio.AddDays(1).Year, ProximaFechaEnvio.AddDays(1).Month, ProximaFechaEnvio.AddDays(1).Day, HorasProgramadas, 0, 0)
-                    ProximaFechaEnvio = ProximaFechaProgramada
+                    ProximaFechaEnvio = New DateTime(ProximaFechaEnvio.AddDays(1).Year, ProximaFechaEnvio.AddDays(1).Month, ProximaFechaEnvio.AddDays(1).Day, HorasProgramadas, 0, 0)
 
 
                     Me.lblFechaEnvioProximoArchivo.Text = ProximaFechaEnvio.ToString("dd-MM-yyyy HH:mm:ss")

@@ -97,14 +97,11 @@ Namespace ASP
             Dim ctrl As HtmlHead = New HtmlHead("head")
             Dim parser As IParserAccessor = ctrl
             ' The empty title is filled by whatever title the content page sets.
-            Dim title As HtmlTitle = Me.__BuildControlTitle()
-            parser.AddParsedSubObject(title)
+            parser.AddParsedSubObject(Me.__BuildControlTitle())
             ' The stylesheet is added before the head region, so head content from a content page
             ' comes later and wins over Estilo.css at equal specificity.
-            Dim styleLink As HtmlLink = Me.__BuildControlStyleLink()
-            parser.AddParsedSubObject(styleLink)
-            Dim headHolder As ContentPlaceHolder = Me.__BuildControlhead()
-            parser.AddParsedSubObject(headHolder)
+            parser.AddParsedSubObject(Me.__BuildControlStyleLink())
+            parser.AddParsedSubObject(Me.__BuildControlhead())
             Return ctrl
         End Function
 
@@ -170,22 +167,14 @@ Namespace ASP
         Private Sub __BuildControlScripts(ByVal scripts As ScriptReferenceCollection)
             ' jQuery must be added first. DataTables, jQuery UI, Thickbox, Fancybox and the masked
             ' input plugin all extend the jQuery object and fail if it is not yet defined.
-            Dim jquery As ScriptReference = Me.__BuildControlScriptJquery()
-            scripts.Add(jquery)
-            Dim dataTables As ScriptReference = Me.__BuildControlScriptDataTables()
-            scripts.Add(dataTables)
-            Dim jqueryUi As ScriptReference = Me.__BuildControlScriptJqueryUi()
-            scripts.Add(jqueryUi)
-            Dim funciones As ScriptReference = Me.__BuildControlScriptFunciones()
-            scripts.Add(funciones)
-            Dim fixFocus As ScriptReference = Me.__BuildControlScriptFixFocus()
-            scripts.Add(fixFocus)
-            Dim thickbox As ScriptReference = Me.__BuildControlScriptThickbox()
-            scripts.Add(thickbox)
-            Dim fancybox As ScriptReference = Me.__BuildControlScriptFancybox()
-            scripts.Add(fancybox)
-            Dim maskedInput As ScriptReference = Me.__BuildControlScriptMaskedInput()
-            scripts.Add(maskedInput)
+            scripts.Add(Me.__BuildControlScriptJquery())
+            scripts.Add(Me.__BuildControlScriptDataTables())
+            scripts.Add(Me.__BuildControlScriptJqueryUi())
+            scripts.Add(Me.__BuildControlScriptFunciones())
+            scripts.Add(Me.__BuildControlScriptFixFocus())
+            scripts.Add(Me.__BuildControlScriptThickbox())
+            scripts.Add(Me.__BuildControlScriptFancybox())
+            scripts.Add(Me.__BuildControlScriptMaskedInput())
         End Sub
 
         <DebuggerNonUserCode()>
@@ -364,55 +353,41 @@ Namespace ASP
             ' The script manager sits first inside the server form, ahead of every control and
             ' content region. Content pages on this layout therefore rely on this one instance and
             ' cannot add their own.
-            Dim scriptManager As AjaxControlToolkit.ToolkitScriptManager = Me.__BuildControlToolkitScriptManager1()
-            parser.AddParsedSubObject(scriptManager)
+            parser.AddParsedSubObject(Me.__BuildControlToolkitScriptManager1())
             ' Static markup is cut from the string resource as (offset, length) pairs that lie end
             ' to end. The offset 944 follows 0 + 944, and 1270 follows 944 + 326. Changing any
             ' length means shifting every later offset. The inline LiteralControls do not use the
             ' resource, so 2601 follows 1596 + 1005 directly. The last chunk ends at 5471 + 3998 =
             ' 9469.
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(0, 944, True))
-            Dim numEs As Label = Me.__BuildControllblNumEs()
-            parser.AddParsedSubObject(numEs)
+            parser.AddParsedSubObject(Me.__BuildControllblNumEs())
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(944, 326, True))
-            Dim razonSocial As Label = Me.__BuildControllblRazonSocial()
-            parser.AddParsedSubObject(razonSocial)
+            parser.AddParsedSubObject(Me.__BuildControllblRazonSocial())
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(1270, 326, True))
-            Dim clavePemex As Label = Me.__BuildControllblClavePemex()
-            parser.AddParsedSubObject(clavePemex)
+            parser.AddParsedSubObject(Me.__BuildControllblClavePemex())
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(1596, 1005, True))
-            Dim fechaArchivoUltimoEnvio As Label = Me.__BuildControllblFechaArchivoUltimoEnvio()
-            parser.AddParsedSubObject(fechaArchivoUltimoEnvio)
+            parser.AddParsedSubObject(Me.__BuildControllblFechaArchivoUltimoEnvio())
             ' This closes the date cell and opens the rowspan=3 cell that holds the two stacked
             ' last-submission icons.
             parser.AddParsedSubObject(New LiteralControl("</td>" & vbCrLf & "                                                        <td rowspan=""3"" style=""text-align:center; width:50px"">" & vbCrLf & "                                                            "))
-            Dim ultimoEnvio1 As Image = Me.__BuildControlimgUltimoEnvio1()
-            parser.AddParsedSubObject(ultimoEnvio1)
+            parser.AddParsedSubObject(Me.__BuildControlimgUltimoEnvio1())
             parser.AddParsedSubObject(New LiteralControl("<br />" & vbCrLf & "                                                            "))
-            Dim ultimoEnvio2 As Image = Me.__BuildControlimgUltimoEnvio2()
-            parser.AddParsedSubObject(ultimoEnvio2)
+            parser.AddParsedSubObject(Me.__BuildControlimgUltimoEnvio2())
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(2601, 326, True))
-            Dim fechaEnvioUltimoArchivo As Label = Me.__BuildControllblFechaEnvioUltimoArchivo()
-            parser.AddParsedSubObject(fechaEnvioUltimoArchivo)
+            parser.AddParsedSubObject(Me.__BuildControllblFechaEnvioUltimoArchivo())
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(2927, 330, True))
-            Dim respuestaUltimoEnvio As Label = Me.__BuildControllblRespuestaPEMEXUltimoEnvio()
-            parser.AddParsedSubObject(respuestaUltimoEnvio)
+            parser.AddParsedSubObject(Me.__BuildControllblRespuestaPEMEXUltimoEnvio())
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(3257, 1038, True))
-            Dim fechaArchivoProximoEnvio As Label = Me.__BuildControllblFechaArchivoProximoEnvio()
-            parser.AddParsedSubObject(fechaArchivoProximoEnvio)
+            parser.AddParsedSubObject(Me.__BuildControllblFechaArchivoProximoEnvio())
             ' This is the same rowspan=3 icon cell for the next submission, vertically centred.
             parser.AddParsedSubObject(New LiteralControl("</td>" & vbCrLf & "                                                        <td rowspan=""3"" style=""text-align:center; width:50px;vertical-align: middle"">" & vbCrLf & "                                                            "))
-            Dim proximoEnvio As Image = Me.__BuildControlimgProximoEnvio()
-            parser.AddParsedSubObject(proximoEnvio)
+            parser.AddParsedSubObject(Me.__BuildControlimgProximoEnvio())
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(4295, 326, True))
-            Dim fechaEnvioProximoArchivo As Label = Me.__BuildControllblFechaEnvioProximoArchivo()
-            parser.AddParsedSubObject(fechaEnvioProximoArchivo)
+            parser.AddParsedSubObject(Me.__BuildControllblFechaEnvioProximoArchivo())
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(4621, 322, True))
-            Dim estatusArchivoProximoEnvio As Label = Me.__BuildControllblEstatusArchivoProximoEnvio()
-            parser.AddParsedSubObject(estatusArchivoProximoEnvio)
+            parser.AddParsedSubObject(Me.__BuildControllblEstatusArchivoProximoEnvio())
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(4943, 528, True))
-            Dim mainHolder As ContentPlaceHolder = Me.__BuildControlContentPlaceHolder1()
-            parser.AddParsedSubObject(mainHolder)
+            parser.AddParsedSubObject(Me.__BuildControlContentPlaceHolder1())
             ' This is the final resource chunk, covering markup after the main content region up
             ' to the closing form tag.
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(5471, 3998, True))
@@ -425,11 +400,9 @@ Namespace ASP
             ' The document is assembled in a fixed order: doctype and html open, head, body with
             ' the form, then closing tags. Reordering these calls reorders the output.
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "<!DOCTYPE html>" & vbCrLf & "<html xmlns=""http://www.w3.org/1999/xhtml"">" & vbCrLf))
-            Dim htmlHead As HtmlHead = Me.__BuildControlHtmlHead()
-            parser.AddParsedSubObject(htmlHead)
+            parser.AddParsedSubObject(Me.__BuildControlHtmlHead())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "<body>" & vbCrLf & "    "))
-            Dim form As HtmlForm = Me.__BuildControlform1()
-            parser.AddParsedSubObject(form)
+            parser.AddParsedSubObject(Me.__BuildControlform1())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "</body>" & vbCrLf & "</html>" & vbCrLf))
         End Sub
 

@@ -516,32 +516,25 @@ Namespace ASP
         Private Sub __BuildControlContent2(ByVal __ctrl As Control)
             Dim __parser As IParserAccessor = __ctrl
             __parser.AddParsedSubObject(New LiteralControl(vbCrLf & "    <table style=""height:500px; width: 100%"">" & vbCrLf & "        <tr>" & vbCrLf & "            <td style=""height:1px;"">&nbsp;</td>" & vbCrLf & "        </tr>" & vbCrLf & "        <tr>" & vbCrLf & "            <td style=""height:50px; text-align: center"">" & vbCrLf & "                "))
-            Dim titleLabel As Label = Me.__BuildControllblTitulo()
-            __parser.AddParsedSubObject(titleLabel)
+            __parser.AddParsedSubObject(Me.__BuildControllblTitulo())
             ' The arguments are an offset and a length into the string resource read in the
             ' constructor. They must stay in step with that resource, or the wrong markup is
             ' emitted.
             __parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(1760, 568, True))
-            Dim startDateTextBox As TextBox = Me.__BuildControltxtFechaInicial()
-            __parser.AddParsedSubObject(startDateTextBox)
+            __parser.AddParsedSubObject(Me.__BuildControltxtFechaInicial())
             __parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                            "))
-            Dim startDateCalendar As Global.AjaxControlToolkit.CalendarExtender = Me.__BuildControlceFechaInicial()
-            __parser.AddParsedSubObject(startDateCalendar)
+            __parser.AddParsedSubObject(Me.__BuildControlceFechaInicial())
             ' Literal markup between the two date boxes, taken from the same string resource by
             ' offset and length.
             __parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(2328, 286, True))
-            Dim endDateTextBox As TextBox = Me.__BuildControltxtFechaFinal()
-            __parser.AddParsedSubObject(endDateTextBox)
+            __parser.AddParsedSubObject(Me.__BuildControltxtFechaFinal())
             __parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                            "))
-            Dim endDateCalendar As Global.AjaxControlToolkit.CalendarExtender = Me.__BuildControlceFechaFinal()
-            __parser.AddParsedSubObject(endDateCalendar)
+            __parser.AddParsedSubObject(Me.__BuildControlceFechaFinal())
             __parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                        </td>" & vbCrLf & "                                    </tr>" & vbCrLf & "                                    <tr>" & vbCrLf & "                                        <td colspan=""2"" align=""right"">" & vbCrLf & "                                            "))
-            Dim searchButton As Button = Me.__BuildControlbtnBuscar()
-            __parser.AddParsedSubObject(searchButton)
+            __parser.AddParsedSubObject(Me.__BuildControlbtnBuscar())
             ' Literal markup between the search button and the grid, from the string resource.
             __parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(2614, 475, True))
-            Dim transmissionsGrid As GridView = Me.__BuildControlgvTransmisiones()
-            __parser.AddParsedSubObject(transmissionsGrid)
+            __parser.AddParsedSubObject(Me.__BuildControlgvTransmisiones())
             __parser.AddParsedSubObject(New LiteralControl(vbCrLf & "            </td>" & vbCrLf & "        </tr>" & vbCrLf & "    </table>" & vbCrLf))
         End Sub
 

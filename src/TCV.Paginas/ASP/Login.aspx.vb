@@ -165,47 +165,27 @@ Namespace ASP
 
         <System.Diagnostics.DebuggerNonUserCode()>
         Private Sub __BuildControlContent2(ByVal __ctrl As Control)
-            Dim ctrlLabel4 As Label
-            Dim ctrlLbl As Label
-            Dim ctrlLabel1 As Label
-            Dim ctrlUsuario As TextBox
-            Dim ctrlRFVRFC As RequiredFieldValidator
-            Dim ctrlLabel2 As Label
-            Dim ctrlContraseña As TextBox
-            Dim ctrlRFVNumFacturaE1 As RequiredFieldValidator
-            Dim ctrlMensaje As Label
-            Dim ctrlEntrar As Button
             Dim parser As IParserAccessor = __ctrl
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(0, 297, True))
-            ctrlLabel4 = Me.__BuildControlLabel4()
-            parser.AddParsedSubObject(ctrlLabel4)
+            parser.AddParsedSubObject(Me.__BuildControlLabel4())
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(297, 712, True))
-            ctrlLabel1 = Me.__BuildControlLabel1()
-            parser.AddParsedSubObject(ctrlLabel1)
+            parser.AddParsedSubObject(Me.__BuildControlLabel1())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                        </td>" & vbCrLf & "                                        <td align=""left"" style=""width: 60%"">" & vbCrLf & "                                            "))
-            ctrlUsuario = Me.__BuildControltxtUsuario()
-            parser.AddParsedSubObject(ctrlUsuario)
+            parser.AddParsedSubObject(Me.__BuildControltxtUsuario())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                            "))
-            ctrlRFVRFC = Me.__BuildControlRFVRFC()
-            parser.AddParsedSubObject(ctrlRFVRFC)
+            parser.AddParsedSubObject(Me.__BuildControlRFVRFC())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                        </td>" & vbCrLf & "                                    </tr>" & vbCrLf & "                                    <tr>" & vbCrLf & "                                        <td align=""right"">" & vbCrLf & "                                            "))
-            ctrlLabel2 = Me.__BuildControlLabel2()
-            parser.AddParsedSubObject(ctrlLabel2)
+            parser.AddParsedSubObject(Me.__BuildControlLabel2())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                        </td>" & vbCrLf & "                                        <td align=""left"">" & vbCrLf & "                                            "))
-            ctrlContraseña = Me.__BuildControltxtContraseña()
-            parser.AddParsedSubObject(ctrlContraseña)
+            parser.AddParsedSubObject(Me.__BuildControltxtContraseña())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                            "))
-            ctrlRFVNumFacturaE1 = Me.__BuildControlRFVNumFacturaE1()
-            parser.AddParsedSubObject(ctrlRFVNumFacturaE1)
+            parser.AddParsedSubObject(Me.__BuildControlRFVNumFacturaE1())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                        </td>" & vbCrLf & "                                    </tr>" & vbCrLf & "                                    <tr>" & vbCrLf & "                                        <td align=""center"" colspan=""2"">" & vbCrLf & "                                            "))
-            ctrlMensaje = Me.__BuildControllblMensaje()
-            parser.AddParsedSubObject(ctrlMensaje)
+            parser.AddParsedSubObject(Me.__BuildControllblMensaje())
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(1009, 486, True))
-            ctrlEntrar = Me.__BuildControlbtnEntrar()
-            parser.AddParsedSubObject(ctrlEntrar)
+            parser.AddParsedSubObject(Me.__BuildControlbtnEntrar())
             parser.AddParsedSubObject(New LiteralControl("</td>" & vbCrLf & "                                    </tr>" & vbCrLf & "                                    <tr>" & vbCrLf & "                                        <td colspan=""2"" style=""display: none"" id=""td"">" & vbCrLf & "                                            "))
-            ctrlLbl = Me.__BuildControllbl()
-            parser.AddParsedSubObject(ctrlLbl)
+            parser.AddParsedSubObject(Me.__BuildControllbl())
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(1495, 265, True))
         End Sub
 
